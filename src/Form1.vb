@@ -109,7 +109,9 @@ Public Class Form1
                     FileOpen(1, fn, OpenMode.Binary) 'pour lire données binaires
                     FileGet(1, tab3, offset)   ' "offset", pour accéder aux données ( sur 4 octets)
                     FileClose(1)
-                    i = 0
+                    ' FileGet positions are 1-based, so position offset is the byte before the
+                    ' pixel data: tab3(0) holds that byte and pixel i is tab3(i + 1).
+                    i = 1
                     xx = xx + z
                     ' Only reached with z = 0, so each row is copied whole. BMP rows are stored
                     ' bottom-up, and inverse_image then flips them so row 0 is the top row that
@@ -791,11 +793,12 @@ Public Class Form1
         FileClose(1)
 
         For i = 0 To bytes - 1
-            ' Compacting in place works because the read index 3 * i + c is never below the write
-            ' index i, so no source byte is overwritten before it is read. BMP pixels are stored
-            ' blue, green, red, so c = 0 is blue, 1 green and 2 red. With xx a multiple of 4, 3 *
-            ' xx is one too, so these 24-bit rows carry no padding.
-            tab3(i) = tab3(i * 3 + c)
+            ' The read starts at the byte before the pixel data, so channel c of pixel i is
+            ' tab3(3 * i + c + 1). Compacting in place works because that read index is above the
+            ' write index i, so no source byte is overwritten before it is read. BMP pixels are
+            ' stored blue, green, red, so c = 0 is blue, 1 green and 2 red. With xx a multiple of
+            ' 4, 3 * xx is one too, so these 24-bit rows carry no padding.
+            tab3(i) = tab3(i * 3 + c + 1)
             tab1(i) = tab3(i)
         Next
         ReDim Preserve tab3(bytes)
@@ -832,9 +835,9 @@ Public Class Form1
 
         'traitement
         For i = 0 To bytes - 1
-            temp = tab3(i * 3)
-            temp = temp + tab3(i * 3 + 1)
+            temp = tab3(i * 3 + 1)
             temp = temp + tab3(i * 3 + 2)
+            temp = temp + tab3(i * 3 + 3)
             tab3(i) = temp \ 3
             tab1(i) = tab3(i)
         Next

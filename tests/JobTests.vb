@@ -11,4 +11,52 @@ Public Class JobTests
             Assert.False(f.TabControl1.Visible Or f.Panel1.Visible)
         End Using
     End Sub
+
+    <Fact>
+    Sub Open8Bit_ReadsTheHeaderAndShowsTheImageTopRowFirst()
+        Dim path = Bmp("open8", 64, 60, 8, Function(x, y, c) (3 * y + x) Mod 256)
+        Using f = Open(path)
+            Assert.Equal(path, f.TB_nom_fichier.Text)
+            Assert.Equal({"64", "60", " 8 bits"}, {f.TB_largeur.Text, f.TB_hauteur.Text, f.codagecouleur.Text})
+            Assert.True(f.TabControl1.Visible)
+            For Each p In {(0, 0), (63, 0), (0, 1), (3, 5), (63, 59)}
+                Assert.Equal(3 * p.Item2 + p.Item1, Px(f, p.Item1, p.Item2))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Sub OpenWidthNotMultipleOf4_WritesA24BitMod4CopyAndOpensTheConversionPanel()
+        Dim path = Bmp("narrow", 62, 60, 8, Function(x, y, c) 100)
+        Using f = Open(path)
+            Dim copy = path.Replace(".bmp", "_mod4.bmp")
+            Assert.True(IO.File.Exists(copy))
+            Using b As New Bitmap(copy)
+                Assert.Equal((64, 60, Imaging.PixelFormat.Format24bppRgb), (b.Width, b.Height, b.PixelFormat))
+            End Using
+            Assert.Equal({"64", " 24 bits"}, {f.TB_largeur.Text, f.codagecouleur.Text})
+            Assert.True(f.Panel1.Visible)
+            Assert.False(f.TabControl1.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Sub Convert24Bit_EachChannelOrTheAverageThenOkShowsTheTabs()
+        ' Blue, green and red differ on every pixel, and red is not symmetric in x or y.
+        Dim pixel As Func(Of Integer, Integer, Integer, Integer) = Function(x, y, c) {60, 255 - x - y, x + 2 * y}(c)
+        Using f = Open(Bmp("colour", 64, 64, 24, pixel))
+            For Each ch In {("B_blue_Click", 0), ("B_green_Click", 1), ("B_red_Click", 2)}
+                Fire(f, ch.Item1)
+                For Each p In {(0, 0), (63, 0), (5, 9), (63, 63)}
+                    Assert.Equal(pixel(p.Item1, p.Item2, ch.Item2), Px(f, p.Item1, p.Item2))
+                Next
+            Next
+            Fire(f, "B_rvb_Click")
+            Assert.Equal((60 + 255 - 12 + 7 + 2 * 5) \ 3, Px(f, 7, 5))
+            Fire(f, "B_none_Click")
+            Assert.False(f.Panel1.Visible)
+            Assert.True(f.TabControl1.Visible)
+            Assert.Equal(" 8 bits", f.codagecouleur.Text)
+        End Using
+    End Sub
 End Class
