@@ -178,6 +178,7 @@ Public Class Form1
         TextBox1.Text = force
         moyennes_lignes_colonnes()
         lissage()
+        maximums_lignes_colonnes()
         tab1_to_picbox()
 
     End Sub

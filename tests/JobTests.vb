@@ -59,4 +59,34 @@ Public Class JobTests
             Assert.Equal(" 8 bits", f.codagecouleur.Text)
         End Using
     End Sub
+
+    <Fact>
+    Sub Transversalium_CorrectionsKeepTheBrightestBandAndLiftTheRest()
+        Dim pixel As Func(Of Integer, Integer, Integer, Integer) = Function(x, y, c) If(x = 32 Or y = 32, 120, 100)
+        Using f = Open(Bmp("banded", 64, 64, 8, pixel))
+            f.TrackBar1.Value = 1
+            f.TB_F2.Value = 60
+            ' Horizontal keeps row 32, Vertical column 32, H and V their crossing.
+            For Each c In {("Button2_Click", True, False), ("Button3_Click", False, True), ("Button4_Click", True, True)}
+                Fire(f, c.Item1)
+                For y = 0 To 63
+                    For x = 0 To 63
+                        If (y = 32 Or Not c.Item2) And (x = 32 Or Not c.Item3) Then
+                            Assert.Equal(pixel(x, y, 0), Px(f, x, y))
+                        Else
+                            Assert.True(Px(f, x, y) > pixel(x, y, 0), $"{c.Item1} at {x}, {y}")
+                        End If
+                    Next
+                Next
+            Next
+            Assert.Equal({"10", "60"}, {f.TextBox1.Text, f.TextBox7.Text})
+            Dim lifted = Px(f, 0, 0)
+            Fire(f, "Button5_Click")
+            Assert.Equal(100, Px(f, 0, 0))
+            Fire(f, "Button4_Click")
+            Fire(f, "Button8_Click")
+            Fire(f, "Button5_Click")
+            Assert.Equal(lifted, Px(f, 0, 0))
+        End Using
+    End Sub
 End Class
