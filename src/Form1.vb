@@ -72,7 +72,7 @@ Public Class Form1
 
                 TB_largeur.Text = xx
                 TB_hauteur.Text = yy
-                bytes = xx * yy
+                bytes = CLng(xx) * yy
                 FileClose(1)
                 codagecouleur.Text = Str(nc) & " bits"
                 If ty = 66 Then
