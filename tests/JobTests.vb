@@ -89,4 +89,176 @@ Public Class JobTests
             Assert.Equal(lifted, Px(f, 0, 0))
         End Using
     End Sub
+
+    <Fact>
+    Sub Histogram_DrawnOnMouseEntryThenStretchedAndValidated()
+        ' Row 40 holds the levels 0, 4, ... 252 once each; every other pixel is 100.
+        Using f = Open(Bmp("levels", 64, 64, 8, Function(x, y, c) If(y = 40, 4 * x, 100)))
+            For Each logScale In {False, True}
+                f.CB_log.Checked = logScale
+                Fire(f, "Histogram_MouseEnter")
+                Dim shot As New Bitmap(259, 259)
+                Graphics.FromImage(shot).CopyFromScreen(f.PB_histo.PointToScreen(Point.Empty), Point.Empty, shot.Size)
+                ' Level 100 fills its column; level 4, seen once, shows only on the log scale.
+                Assert.Equal(Color.White.ToArgb(), shot.GetPixel(100, 10).ToArgb())
+                Assert.Equal(logScale, shot.GetPixel(4, 240).ToArgb() = Color.White.ToArgb())
+                Assert.NotEqual(Color.White.ToArgb(), shot.GetPixel(2, 240).ToArgb())
+            Next
+            f.TB_LUTmini.Value = 48
+            Fire(f, "TB_LUTmini_MouseUp")
+            f.TB_LUTmaxi.Value = 152
+            Fire(f, "TB_LUTmaxi_MouseUp")
+            ' Levels at or below 48 go to 0, at or above 152 to 255, and between them stretch.
+            Assert.Equal({0, 0, 9, 127, 255, 255}, {11, 12, 13, 25, 38, 39}.Select(Function(x) Px(f, x, 40)))
+            Assert.Equal(127, Px(f, 0, 0))
+            Fire(f, "Button7_Click")
+            Assert.Equal((0, 255), (f.TB_LUTmini.Value, f.TB_LUTmaxi.Value))
+            Fire(f, "Button5_Click")
+            Assert.Equal({9, 127}, {Px(f, 13, 40), Px(f, 0, 0)})
+        End Using
+    End Sub
+
+    <Fact>
+    Sub Mask_KeepsTheRectangleOutOfTheMeansUntilStopped()
+        Using f = Open(Bmp("spot", 64, 64, 8, Function(x, y, c) If(x >= 20 And x < 30 And y >= 20 And y < 30, 200, 100)))
+            ' Screen pixels per image pixel, as the picture box shows the image.
+            Dim rx = f.PictureBox1.Width / 64, ry = f.PictureBox1.Height / 64
+            Fire(f, "BT_mask_Click")
+            Fire(f, "PictureBox1_MouseDown", CInt(20.5 * rx), CInt(20.5 * ry))
+            Fire(f, "PictureBox1_MouseMove", CInt(29.5 * rx), CInt(29.5 * ry))
+            Answer("OK")
+            Fire(f, "PictureBox1_MouseUp", CInt(29.5 * rx), CInt(29.5 * ry))
+            Assert.Equal("Are you sure ?", Said)
+            Fire(f, "Button12_Click")
+            Assert.Equal({0, 255, 255, 0}, {Px(f, 19, 19), Px(f, 20, 20), Px(f, 29, 29), Px(f, 30, 29)})
+            ' Without the spot, every row and column mean is 100, so nothing is corrected.
+            Fire(f, "Button2_Click")
+            Assert.Equal({100, 200, 100}, {Px(f, 0, 0), Px(f, 25, 25), Px(f, 40, 25)})
+            Fire(f, "Button11_Click")
+            Fire(f, "Button2_Click")
+            Assert.True(Px(f, 0, 0) > 100)
+        End Using
+    End Sub
+
+    <Fact>
+    Sub Sharpen_RaisesAPeakAndKeepsFlatAreas()
+        Using f = Open(Bmp("peak", 64, 64, 8, Function(x, y, c) If(x = 10 And y = 10, 150, 100)))
+            Fire(f, "B_sharpen_Click")
+            Assert.Equal({(150 * 9 - 400) \ 5, (900 - 150 - 300) \ 5, 100}, {Px(f, 10, 10), Px(f, 11, 10), Px(f, 30, 30)})
+        End Using
+    End Sub
+
+    <Fact>
+    Sub Geometry_ThresholdStraightensTheDiscAndValidateOpensTheMeasuringPanel()
+        ' A bright band 7 pixels wide whose centre moves one column to the right on each row.
+        Using f = Open(Bmp("slant", 96, 64, 8, Function(x, y, c) If(Math.Abs(x - 16 - y) <= 3, 200, 10)))
+            f.TabControl1.SelectedTab = f.TabPage3
+            f.TrackBar2.Value = 200
+            Fire(f, "TrackBar2_MouseUp")
+            Assert.Equal({"200", "255"}, {f.TextBox2.Text, CStr(Px(f, 16, 0))})
+            Fire(f, "B_ellipse_to_circle_Click")
+            For y = 0 To 63
+                Assert.Equal({10, 200, 10}, {Px(f, 44, y), Px(f, 48, y), Px(f, 52, y)})
+            Next
+            Fire(f, "Button9_Click")
+            Assert.True(f.Panel2.Visible)
+            Assert.Equal((170, 230, 200), (f.TrackBar3.Minimum, f.TrackBar3.Maximum, f.TrackBar4.Value))
+            Assert.Equal("200", f.TextBox3.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Sub AutoThreshold_PicksALevelOnTheDiscEdgeAndMarksItsPixels()
+        ' A disc at level 200 on a background of 20, with an edge ramp 8 pixels wide.
+        Dim pixel As Func(Of Integer, Integer, Integer, Integer) =
+            Function(x, y, c) CInt(Math.Max(20, Math.Min(200, 20 + (20 - Math.Sqrt((x - 32) ^ 2 + (y - 32) ^ 2)) * 22.5)))
+        Using f = Open(Bmp("disc", 64, 64, 8, pixel))
+            f.TabControl1.SelectedTab = f.TabPage3
+            Fire(f, "Button6_Click")
+            Dim w = f.TrackBar2.Value
+            Assert.Equal(CStr(w), f.TextBox2.Text)
+            Assert.InRange(w, 21, 199)
+            Dim marked = 0
+            For y = 0 To 63
+                For x = 0 To 63
+                    Assert.Equal(pixel(x, y, 0) = w, Px(f, x, y) = 255)
+                    If Px(f, x, y) = 255 Then marked += 1
+                Next
+            Next
+            Assert.True(marked > 0)
+        End Using
+    End Sub
+
+    <Fact>
+    Sub Measure_GivesBothDiametersThenSavesTheCircle()
+        ' Left and right edges at level 100 on columns 12 and 52, top and bottom at 150 on rows 7 and 57.
+        Dim path = Bmp("oval", 64, 64, 8, Function(x, y, c) If(x < 12 Or x > 52 Or y < 7 Or y > 57, 10, If(x = 12 Or x = 52, If(y = 7 Or y = 57, 10, 100), If(y = 7 Or y = 57, 150, 200))))
+        Using f = Open(path)
+            f.TabControl1.SelectedTab = f.TabPage3
+            f.TrackBar2.Value = 120
+            Fire(f, "TrackBar2_MouseUp")
+            Fire(f, "Button9_Click")
+            f.TrackBar4.Value = 100
+            Fire(f, "TrackBar4_Scroll")
+            f.TrackBar3.Value = 150
+            Fire(f, "TrackBar3_Scroll")
+            Assert.Equal({"40", "50"}, {f.TextBox5.Text, f.TextBox6.Text})
+            Dim final = path.Replace(".bmp", "_final.bmp")
+            Answer("Save", final)
+            Fire(f, "Button10_Click")
+            Using b As New Bitmap(final)
+                Assert.Equal((64 * 50 \ 40, 64, 200), (b.Width, b.Height, CInt(b.GetPixel(40, 32).R)))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Sub Save_WritesTheShownImage()
+        Dim path = Bmp("tosave", 64, 64, 8, Function(x, y, c) (x + 3 * y) Mod 256)
+        Using f = Open(path)
+            Dim saved = path.Replace(".bmp", "_x.bmp")
+            Answer("Save", saved)
+            Fire(f, "B_save_Click")
+            Using b As New Bitmap(saved)
+                Assert.Equal({0, 63, 3 * 63 + 5}, {b.GetPixel(0, 0).R, b.GetPixel(63, 0).R, b.GetPixel(5, 63).R})
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Sub Help_EachInfoLabelShowsItsMessage()
+        Using f = Start()
+            For Each l In {("INFO1", "Choose a 8 bits .BMP"), ("Label13", "refresh the histogram"), ("Label14", "Four buttons"),
+                           ("Label15", "synthetic flat"), ("Label16", "Mask option"), ("Label17", "second pass"),
+                           ("Label18", "edge of the solar ellipse"), ("Label19", "Two thresholds"), ("Label20", "_x.bmp")}
+                Said = Nothing
+                Answer("OK")
+                Fire(f, l.Item1 & "_Click")
+                Assert.Contains(l.Item2, Said)
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Sub Resize_KeepsThePictureSquareAndMovesTheBottomControls()
+        Using f = Start()
+            f.Size = New Size(1000, 700)
+            Assert.Equal((f.Height - 80, f.Height - 80), (f.PictureBox1.Width, f.PictureBox1.Height))
+            Assert.Equal(f.PictureBox1.Width + 340, f.Width)
+            Assert.Equal((New Point(208, f.Height - 58), New Point(13, f.Height - 49)), (f.B_save.Location, f.LinkLabel1.Location))
+        End Using
+    End Sub
+
+    <Fact>
+    Sub ConvertToMonochrome_WeighsRedGreenAndBlue()
+        Dim colour As New Bitmap(5, 2)
+        colour.SetResolution(96, 96) ' as on Windows; a new Bitmap under Mono has 0 dpi, which SetResolution refuses
+        colour.SetPixel(4, 0, Color.Red)
+        colour.SetPixel(4, 1, Color.Lime)
+        colour.SetPixel(0, 1, Color.White)
+        Using f As New Form1(), grey = f.ConvertToMonochrome(colour)
+            Assert.Equal(Imaging.PixelFormat.Format8bppIndexed, grey.PixelFormat)
+            Assert.Equal({76, 150, 255, 0}, {grey.GetPixel(4, 0).R, grey.GetPixel(4, 1).R, grey.GetPixel(0, 1).R, grey.GetPixel(0, 0).R})
+        End Using
+    End Sub
 End Class
