@@ -39,12 +39,14 @@ Module Helpers
         AddHandler t.Tick,
             Sub()
                 For Each d As Form In Application.OpenForms.Cast(Of Form).ToList()
-                    If TypeOf d Is Form1 Then Continue For
+                    Dim b = d.Controls.OfType(Of Button).FirstOrDefault(Function(c) c.Text = button)
+                    ' A dialog that is not shown yet would ignore the click; the next tick tries again.
+                    If TypeOf d Is Form1 OrElse b Is Nothing OrElse Not (d.Visible And b.CanSelect) Then Continue For
                     t.Stop()
                     Said = d.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(d)
                     Dim boxes = d.Controls.OfType(Of ComboBox).Where(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown)
                     If path IsNot Nothing Then boxes.First().Text = path
-                    d.Controls.OfType(Of Button).First(Function(b) b.Text = button).PerformClick()
+                    b.PerformClick()
                 Next
             End Sub
         t.Start()
