@@ -181,8 +181,9 @@ Public Class JobTests
             Dim marked = 0
             For y = 0 To 63
                 For x = 0 To 63
-                    Assert.Equal(pixel(x, y, 0) = w, Px(f, x, y) = 255)
-                    If Px(f, x, y) = 255 Then marked += 1
+                    Dim white = Px(f, x, y) = 255
+                    Assert.Equal(pixel(x, y, 0) = w, white)
+                    If white Then marked += 1
                 Next
             Next
             Assert.True(marked > 0)
