@@ -5,7 +5,7 @@ Public Class Form1
     Dim xx, yy, xc, yc, xli, li1, li2, offset, pas, img2, temp, imax As Integer
     Dim tot, x, y, z, w, i, vmax, hmax, force, f2, col, vmin, hmin As Integer
     Dim xmi, xma, ymi, yma, cmi, cma, dx, dy As Integer
-    Dim Xstart, ystart, xend, yend, blobh, blobw As Integer
+    Dim Xstart, ystart, xend, yend, blobh, blobw, o As Integer
     Dim reducx, reducy As Single
     Dim nc, flag As Short
     ''' <summary>
@@ -15,7 +15,7 @@ Public Class Form1
     Dim R As Integer = 2
     Dim B As Integer = 0
     Dim bytes, img As Long
-    Dim ty, sw, minimage, maximage, moyimage, o As Byte
+    Dim ty, sw, minimage, maximage, moyimage As Byte
     Dim C24 As Integer = 4
     Dim fn, fname As String
     ''' <summary>

@@ -36,4 +36,17 @@ Public Class RuleTests
             Assert.False(IO.File.Exists(path.Replace(".bmp", "_final.bmp")))
         End Using
     End Sub
+
+    <Fact>
+    Sub Corrections_ClampLiftedPixelsAt255()
+        ' Row 32 and column 32 are the bright bands; the pixel at (10, 10) is lifted past 255.
+        Dim pixel As Func(Of Integer, Integer, Integer, Integer) = Function(x, y, c) If(x = 10 And y = 10, 250, If(x = 32 Or y = 32, 120, 100))
+        Using f = Open(Bmp("clamped", 64, 64, 8, pixel))
+            f.TrackBar1.Value = 1
+            For Each handler In {"Button2_Click", "Button3_Click", "Button4_Click"}
+                Fire(f, handler)
+                Assert.Equal(255, Px(f, 10, 10))
+            Next
+        End Using
+    End Sub
 End Class
