@@ -42,11 +42,18 @@ Module Helpers
                     Dim b = d.Controls.OfType(Of Button).FirstOrDefault(Function(c) c.Text = button)
                     ' A dialog that is not shown yet would ignore the click; the next tick tries again.
                     If TypeOf d Is Form1 OrElse b Is Nothing OrElse Not (d.Visible And b.CanSelect) Then Continue For
+                    ' Mono's file dialog draws thumbnails from a thread that holds a lock while it waits for
+                    ' this one, and the click takes that lock: click only while it is free, and keep it.
+                    Dim view = d.Controls.Cast(Of Control).FirstOrDefault(Function(c) c.GetType().Name = "MWFFileView")
+                    Dim thumbs = view?.GetType().GetField("thumbCreator", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(view)
+                    Dim lock = thumbs?.GetType().GetField("lockobject", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(thumbs)
+                    If lock IsNot Nothing AndAlso Not Threading.Monitor.TryEnter(lock) Then Continue For
                     t.Stop()
                     Said = d.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(d)
                     Dim boxes = d.Controls.OfType(Of ComboBox).Where(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown)
                     If path IsNot Nothing Then boxes.First().Text = path
                     b.PerformClick()
+                    If lock IsNot Nothing Then Threading.Monitor.Exit(lock)
                 Next
             End Sub
         t.Start()
