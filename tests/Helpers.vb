@@ -45,11 +45,10 @@ Module Helpers
                     ' Mono's file dialog draws thumbnails from a thread that holds a lock while it waits for
                     ' this one, and the click takes that lock: click only while it is free, and keep it.
                     Dim view = d.Controls.Cast(Of Control).FirstOrDefault(Function(c) c.GetType().Name = "MWFFileView")
-                    Dim thumbs = view?.GetType().GetField("thumbCreator", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(view)
-                    Dim lock = thumbs?.GetType().GetField("lockobject", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(thumbs)
+                    Dim lock = Hidden(Hidden(view, "thumbCreator"), "lockobject")
                     If lock IsNot Nothing AndAlso Not Threading.Monitor.TryEnter(lock) Then Continue For
                     t.Stop()
-                    Said = d.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(d)
+                    Said = Hidden(d, "msgbox_text")
                     Dim boxes = d.Controls.OfType(Of ComboBox).Where(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown)
                     If path IsNot Nothing Then boxes.First().Text = path
                     b.PerformClick()
@@ -58,6 +57,11 @@ Module Helpers
             End Sub
         t.Start()
         Return t
+    End Function
+
+    ' Value of the private field name of o, or Nothing where o or the field is missing.
+    Function Hidden(o As Object, name As String) As Object
+        Return o?.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(o)
     End Function
 
     Function Start() As Form1
