@@ -65,6 +65,10 @@ Module Helpers
     End Function
 
     Function Start() As Form1
+        ' Mono's file dialog opens in the folder it last used, kept in ~/.mono/mwf_config, and refuses
+        ' every name once that folder is gone: each run starts without it.
+        Dim config = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), ".mono", "mwf_config")
+        If IO.File.Exists(config) Then IO.File.Delete(config)
         Dim f As New Form1()
         f.Show()
         Application.DoEvents()
