@@ -1022,8 +1022,8 @@ Public Class Form1
 
     Public Sub B_save_Click(sender As Object, e As EventArgs) Handles B_save.Click
         FileClose()
-        ' Replace is case-sensitive, so only a lower-case ".bmp" name gets the suffix.
-        SaveFileDialog1.FileName = Replace(fn, ".bmp", "_x.bmp")
+        ' Replace matches ".bmp" in any case, so an upper-case ".BMP" name gets the suffix too.
+        SaveFileDialog1.FileName = Replace(fn, ".bmp", "_x.bmp", Compare:=CompareMethod.Text)
         SaveFileDialog1.Filter = "images 8 bits mono|*.bmp"
         If SaveFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then
             Return
@@ -1064,7 +1064,7 @@ Public Class Form1
             Dim rect As New Rectangle(0, 0, la, hi)
             canevas.DrawImage(PictureBox1.Image, rect)
             FileClose()
-            SaveFileDialog1.FileName = Replace(fn, ".bmp", "_final.bmp")
+            SaveFileDialog1.FileName = Replace(fn, ".bmp", "_final.bmp", Compare:=CompareMethod.Text)
             SaveFileDialog1.Filter = "images 8 bits mono|*.bmp"
             If SaveFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then
                 Button10.BackColor = System.Drawing.Color.FromArgb(255, 212, 208, 200)
@@ -1396,7 +1396,7 @@ Public Class Form1
 
         FileClose()
         Application.DoEvents()
-        fn = Replace(fn, ".bmp", "_mod4.bmp")
+        fn = Replace(fn, ".bmp", "_mod4.bmp", Compare:=CompareMethod.Text)
         bmpfinal.Save(fn, Imaging.ImageFormat.Bmp)
         canevas.Dispose()
         bmpfinal.Dispose()

@@ -38,6 +38,13 @@ Public Class JobTests
             Assert.True(f.Panel1.Visible)
             Assert.False(f.TabControl1.Visible)
         End Using
+        ' An upper-case ".BMP" gets its own copy too, and the source is left as it was.
+        Dim upper = IO.Path.Combine(Folder, "NARROWUP.BMP")
+        IO.File.Copy(path, upper)
+        Using f = Open(upper)
+            Assert.True(IO.File.Exists(IO.Path.Combine(Folder, "NARROWUP_mod4.bmp")))
+            Assert.Equal(IO.File.ReadAllBytes(path), IO.File.ReadAllBytes(upper))
+        End Using
     End Sub
 
     <Fact>
@@ -194,7 +201,8 @@ Public Class JobTests
     Sub Measure_GivesBothDiametersThenSavesTheCircle()
         ' Left and right edges at level 100 on columns 12 and 52, top and bottom at 150 on rows 7 and 57.
         Dim path = Bmp("oval", 64, 64, 8, Function(x, y, c) If(x < 12 Or x > 52 Or y < 7 Or y > 57, 10, If(x = 12 Or x = 52, If(y = 7 Or y = 57, 10, 100), If(y = 7 Or y = 57, 150, 200))))
-        Using f = Open(path)
+        IO.File.Move(path, IO.Path.ChangeExtension(path, ".BMP"))
+        Using f = Open(IO.Path.ChangeExtension(path, ".BMP"))
             f.TabControl1.SelectedTab = f.TabPage3
             f.TrackBar2.Value = 120
             Fire(f, "TrackBar2_MouseUp")
@@ -205,6 +213,10 @@ Public Class JobTests
             Fire(f, "TrackBar3_Scroll")
             Assert.Equal({"40", "50"}, {f.TextBox5.Text, f.TextBox6.Text})
             Dim final = path.Replace(".bmp", "_final.bmp")
+            ' Cancelled, the dialog has offered "_final.bmp" beside the upper-case source.
+            Answer("Cancel")
+            Fire(f, "Button10_Click")
+            Assert.Equal(final, f.SaveFileDialog1.FileName)
             Answer("Save", final)
             Fire(f, "Button10_Click")
             Using b As New Bitmap(final)
@@ -216,8 +228,13 @@ Public Class JobTests
     <Fact>
     Sub Save_WritesTheShownImage()
         Dim path = Bmp("tosave", 64, 64, 8, Function(x, y, c) (x + 3 * y) Mod 256)
-        Using f = Open(path)
+        IO.File.Move(path, IO.Path.ChangeExtension(path, ".BMP"))
+        Using f = Open(IO.Path.ChangeExtension(path, ".BMP"))
             Dim saved = path.Replace(".bmp", "_x.bmp")
+            ' Cancelled, the dialog has offered "_x.bmp" beside the upper-case source.
+            Answer("Cancel")
+            Fire(f, "B_save_Click")
+            Assert.Equal(saved, f.SaveFileDialog1.FileName)
             Answer("Save", saved)
             Fire(f, "B_save_Click")
             Using b As New Bitmap(saved)
