@@ -554,7 +554,7 @@ Public Class Form1
                 End If
             Next
             ' courbe proche du nb d'éléments > var * nb défini
-            histogr(var) = Int((500 * somme) / bytes)  ' 500 choix arbitraire
+            histogr(var) = Int((500L * somme) / bytes)  ' 500 choix arbitraire
             ' The slider follows var only to show progress.
             TrackBar2.Value = var
             Application.DoEvents()
@@ -606,8 +606,8 @@ Public Class Form1
 
         Next
 
-        ' If no pixel sits exactly at level w, the levels one and two below are tried.
-        If flag = 0 Then
+        ' If no pixel sits exactly at level w, the levels one and two below are tried, down to 0.
+        If flag = 0 And w > 0 Then
             w = w - 1
             For i = 0 To bytes - 1      ' Test avec valeur -1, un bricolage à améliorer, analyse de la courbe initiale
 
@@ -618,7 +618,7 @@ Public Class Form1
             Next
         End If
 
-        If flag = 0 Then
+        If flag = 0 And w > 0 Then
             w = w - 1
             For i = 0 To bytes - 1      ' Test avec valeur -2, un bricolage à améliorer
 

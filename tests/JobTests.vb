@@ -195,6 +195,11 @@ Public Class JobTests
             Next
             Assert.True(marked > 0)
         End Using
+        ' Over 4.3 million pixels, at levels 100 and 101 only: no flat stretch and no pixel at 0.
+        Using f = Open(Bmp("bigflat", 2080, 2080, 8, Function(x, y, c) 100 + x Mod 2))
+            Fire(f, "Button6_Click")
+            Assert.Equal((0, "0", 100), (f.TrackBar2.Value, f.TextBox2.Text, Px(f, 0, 0)))
+        End Using
     End Sub
 
     <Fact>
