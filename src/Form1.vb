@@ -151,6 +151,7 @@ Public Class Form1
     End Sub
 
     Sub mini_maxi_moy_histo()
+        Dim w As Long
         ReDim histo(255)
         minimage = 255
         maximage = 0
@@ -410,7 +411,9 @@ Public Class Form1
         Dim ptr1 As IntPtr = bmpData.Scan0
         Runtime.InteropServices.Marshal.Copy(tab3, 0, ptr1, bytes)
         bmp1.UnlockBits(bmpData)
+        Dim shown = PictureBox1.Image
         PictureBox1.Image = bmp1
+        shown?.Dispose()
         Application.DoEvents()
     End Sub
 
@@ -639,7 +642,8 @@ Public Class Form1
     Sub Histogram_MouseEnter(sender As Object, e As EventArgs) Handles Histogram.MouseEnter
         ' Drawing through CreateGraphics is not kept, and the next repaint of PB_histo erases it,
         ' so it is redrawn on every mouse entry.
-        PB_histo.CreateGraphics.Clear(Color.DimGray)
+        Dim g As Graphics = PB_histo.CreateGraphics
+        g.Clear(Color.DimGray)
         Dim h As New Point
         Dim h2 As New Point
         Dim max As Integer = 0
@@ -661,8 +665,9 @@ Public Class Form1
             h.Y = 255
             h2.X = i
             h2.Y = 255 - Int(z)
-            PB_histo.CreateGraphics.DrawLine(Pens.White, h, h2)
+            g.DrawLine(Pens.White, h, h2)
         Next
+        g.Dispose()
 
     End Sub
 
@@ -767,7 +772,9 @@ Public Class Form1
         ' row would be shifted two bytes further than the one before.
         Runtime.InteropServices.Marshal.Copy(tab1, 0, ptr1, bytes)
         bmp1.UnlockBits(bmpData)
+        Dim shown = PictureBox1.Image
         PictureBox1.Image = bmp1
+        shown?.Dispose()
         Application.DoEvents()
     End Sub
 
@@ -1068,6 +1075,8 @@ Public Class Form1
             SaveFileDialog1.Filter = "images 8 bits mono|*.bmp"
             If SaveFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then
                 Button10.BackColor = System.Drawing.Color.FromArgb(255, 212, 208, 200)
+                canevas.Dispose()
+                bmpfinal.Dispose()
                 Return
             End If
             fn = SaveFileDialog1.FileName
@@ -1346,7 +1355,9 @@ Public Class Form1
         Dim ptr1 As IntPtr = bmpData.Scan0
         Runtime.InteropServices.Marshal.Copy(tab2, 0, ptr1, bytes)
         bmp1.UnlockBits(bmpData)
+        Dim shown = PictureBox1.Image
         PictureBox1.Image = bmp1
+        shown?.Dispose()
         Application.DoEvents()
     End Sub
 
