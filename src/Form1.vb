@@ -697,7 +697,7 @@ Public Class Form1
                 End If
             End If
 
-            ProgressBar3.Value = 100 * i / bytes
+            ProgressBar3.Value = 100L * i / bytes
         Next
         tab1_to_picbox()
 
@@ -726,7 +726,7 @@ Public Class Form1
                 End If
             End If
 
-            ProgressBar3.Value = 100 * i / bytes
+            ProgressBar3.Value = 100L * i / bytes
         Next
         tab1_to_picbox()
         ProgressBar3.Visible = False
