@@ -5,7 +5,7 @@ Public Class Form1
     Dim xx, yy, xc, yc, xli, li1, li2, offset, pas, img2, temp, imax As Integer
     Dim tot, x, y, z, w, i, vmax, hmax, force, f2, col, vmin, hmin As Integer
     Dim xmi, xma, ymi, yma, cmi, cma, dx, dy As Integer
-    Dim Xstart, ystart, xend, yend, blobh, blobw, o As Integer
+    Dim Xstart, ystart, xend, yend, blobh, blobw As Integer
     Dim reducx, reducy As Single
     Dim nc, flag As Short
     ''' <summary>
@@ -362,8 +362,7 @@ Public Class Form1
                 ' = 140. TB_F2 has a minimum of 50 and h is never negative after lissage, so the
                 ' divisor is at least 50.
                 i = tab3(x + y * xx) * (f2 + hmax) \ (h(y) + f2)
-                o = Int(i)
-                tab1(x + y * xx) = Math.Min(Math.Max(o, 0), 255)
+                tab1(x + y * xx) = Math.Min(Math.Max(i, 0), 255)
             Next
         Next
         tab1_to_picbox()
@@ -376,8 +375,7 @@ Public Class Form1
             For x = 0 To xx - 1
                 ' The same scaling per column, using v and vmax.
                 i = tab3(x + y * xx) * (f2 + vmax) \ (v(x) + f2)
-                o = Int(i)
-                tab1(x + y * xx) = Math.Min(Math.Max(o, 0), 255)
+                tab1(x + y * xx) = Math.Min(Math.Max(i, 0), 255)
             Next
         Next
         tab1_to_picbox()
@@ -391,8 +389,7 @@ Public Class Form1
                 ' Both profiles are added, and the divisor stays at least f2 because v and h are
                 ' never negative.
                 i = tab3(x + y * xx) * (vmax + hmax + f2) \ (v(x) + h(y) + f2)
-                o = Int(i)
-                tab1(x + y * xx) = Math.Min(Math.Max(o, 0), 255)
+                tab1(x + y * xx) = Math.Min(Math.Max(i, 0), 255)
             Next
         Next
         tab1_to_picbox()
@@ -664,7 +661,7 @@ Public Class Form1
             h.X = i
             h.Y = 255
             h2.X = i
-            h2.Y = 255 - Int(z)
+            h2.Y = 255 - z
             g.DrawLine(Pens.White, h, h2)
         Next
         g.Dispose()
