@@ -508,7 +508,6 @@ Public Class Form1
 
 
     Private Sub TrackBar2_MouseUp(sender As Object, e As MouseEventArgs) Handles TrackBar2.MouseUp
-        Dim k As Object = 0
         Dim val As Short
         val = TrackBar2.Value
 
@@ -517,7 +516,6 @@ Public Class Form1
         For i = 0 To bytes - 1   ' remplacement de val par 255 pour la visu en binaire
             If tab3(i) = val Then
                 tab1(i) = 255
-                k = k + 1
             Else
                 tab1(i) = tab3(i)
 
