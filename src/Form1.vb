@@ -639,8 +639,8 @@ Public Class Form1
         ' so it is redrawn on every mouse entry.
         Dim g As Graphics = PB_histo.CreateGraphics
         g.Clear(Color.DimGray)
-        Dim h As New Point
-        Dim h2 As New Point
+        Dim point1 As New Point
+        Dim point2 As New Point
         Dim max As Integer = 0
         For i = 0 To 255
             If histo(i) > max Then max = histo(i)
@@ -656,11 +656,11 @@ Public Class Form1
             Else
                 z = 255 * histo(i) / max
             End If
-            h.X = i
-            h.Y = 255
-            h2.X = i
-            h2.Y = 255 - z
-            g.DrawLine(Pens.White, h, h2)
+            point1.X = i
+            point1.Y = 255
+            point2.X = i
+            point2.Y = 255 - z
+            g.DrawLine(Pens.White, point1, point2)
         Next
         g.Dispose()
 
